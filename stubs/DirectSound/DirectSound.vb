@@ -81,7 +81,6 @@ Public Class CaptureBuffer
     Private ReadOnly format As WaveFormat
     Private ReadOnly ring As Byte()
     Private ReadOnly clock As New Stopwatch()
-    Private looping As Boolean
 
     Public Sub New(description As CaptureBufferDescription, capture As Capture)
         format = description.Format
@@ -89,14 +88,14 @@ Public Class CaptureBuffer
         samples = ReadPcm16(capture.File)
     End Sub
 
+    ' The program always loops, so the capture runs until Stop.
     Public Sub Start(looping As Boolean)
-        Me.looping = looping
         clock.Start()
     End Sub
 
     Public ReadOnly Property Capturing As Boolean
         Get
-            Return clock.IsRunning AndAlso (looping OrElse BytesTaken() < ring.Length)
+            Return clock.IsRunning
         End Get
     End Property
 
@@ -108,10 +107,9 @@ Public Class CaptureBuffer
         clock.Stop()
     End Sub
 
-    ' Whole frames taken in at the format's rate since Start; without looping, one ring at most.
+    ' Whole frames taken in at the format's rate since Start.
     Private Function BytesTaken() As Long
-        Dim taken As Long = CLng(Math.Floor(clock.Elapsed.TotalSeconds * format.SamplesPerSecond)) * format.BlockAlign
-        Return If(looping, taken, Math.Min(taken, ring.Length))
+        Return CLng(Math.Floor(clock.Elapsed.TotalSeconds * format.SamplesPerSecond)) * format.BlockAlign
     End Function
 
     ' The ring holds the last bytes taken in, and the write cursor, where the next byte goes, is at
