@@ -17,7 +17,7 @@ Public Class Form1
         myMeter.Start()
     End Sub
 
-    Private Sub FindButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FindButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim myMeter As New VolumeMeter
         myMeter.FindDevices()
 
@@ -42,6 +42,9 @@ Public Class Form1
         Private m_frameDelay As Integer = 10
         Private m_autoStart As Boolean = True
         Private components As System.ComponentModel.Container = Nothing
+        ' Default form instances belong to their thread, so the meter thread uses the Form1 of the
+        ' thread that made the meter.
+        Private ReadOnly Form1 As Form1 = My.Forms.Form1
         Sub New()
             MyBase.new()
 
@@ -87,8 +90,11 @@ Public Class Form1
                 ' Looping capture keeps the buffer filling, so reads from the write cursor get
                 ' recent samples.
                 buffer.Start(True)
-                ' updateProgress loops with no exit, so Start does not return to its caller.
-                updateProgress()
+                ' updateProgress loops with no exit, so it runs on its own thread, which does not
+                ' keep the program open.
+                liveVolumeThread = New System.Threading.Thread(AddressOf updateProgress)
+                liveVolumeThread.IsBackground = True
+                liveVolumeThread.Start()
             End If
         End Sub
 

@@ -126,18 +126,22 @@ Public Class MeterTests
     End Sub
 
     <Fact>
-    Public Sub VolumeMeterMetersTheDefaultForm1OfItsThread()
+    Public Sub Form1ListsTheDevicesAndStartMetersTheChosenOne()
         AddDevice("a", Function(n) {16384S, 3277S})
         Dim earlier As WindowsApplication1.Form1 = Nothing
-        ' Start never returns, and default form instances belong to their thread.
-        Dim meterThread As New Thread(Sub()
-                                          Dim meter As New WindowsApplication1.Form1.VolumeMeter()
-                                          meter.FindDevices()
-                                          earlier = WindowsApplication1.My.MyProject.Forms.Form1
-                                          meter.Start()
-                                      End Sub) With {.IsBackground = True}
-        meterThread.Start()
-        Assert.True(WaitFor(Function() earlier IsNot Nothing AndAlso earlier.ProgressBar1.Value = 16384 AndAlso earlier.ProgressBar2.Value = 3277))
+        Dim started As Boolean = False
+        ' Its own UI thread, so that a Start that never returned would hold that thread alone.
+        Dim ui As New Thread(Sub()
+                                 earlier = WindowsApplication1.My.MyProject.Forms.Form1
+                                 earlier.Show()
+                                 earlier.StartButton.PerformClick()
+                                 started = True
+                                 Application.Run(earlier)
+                             End Sub) With {.IsBackground = True}
+        ui.Start()
+        Assert.True(WaitFor(Function() started, 10))
         Assert.Equal({"a"}, earlier.ComboBox1.Items.Cast(Of String)())
+        Assert.True(WaitFor(Function() earlier.ProgressBar1.Value = 16384 AndAlso earlier.ProgressBar2.Value = 3277))
+        earlier.Invoke(Sub() earlier.Close())
     End Sub
 End Class
