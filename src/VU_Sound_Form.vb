@@ -39,6 +39,7 @@ Public Class VU_Sound_Form
     End Sub
 
 
+    Dim captureDevice As Capture
     Dim buffer As CaptureBuffer
     Dim liveVolumeThread As System.Threading.Thread
     Dim m_frameDelay As Integer = 20 'ms
@@ -56,7 +57,7 @@ Public Class VU_Sound_Form
         ' SelectedIndex is −1 when no device is listed.
         If (deviceIndex <> -1) Then
 
-            Dim capture As Microsoft.DirectX.DirectSound.Capture = New Microsoft.DirectX.DirectSound.Capture(microphones(deviceIndex).DriverGuid)
+            captureDevice = New Microsoft.DirectX.DirectSound.Capture(microphones(deviceIndex).DriverGuid)
 
             Dim bufferDescription As Microsoft.DirectX.DirectSound.CaptureBufferDescription = New Microsoft.DirectX.DirectSound.CaptureBufferDescription
 
@@ -73,7 +74,7 @@ Public Class VU_Sound_Form
 
             ' Exactly SAMPLES frames: 8 × 4 = 32 bytes.
             bufferDescription.BufferBytes = SAMPLES * formt.BlockAlign
-            buffer = New Microsoft.DirectX.DirectSound.CaptureBuffer(bufferDescription, capture)
+            buffer = New Microsoft.DirectX.DirectSound.CaptureBuffer(bufferDescription, captureDevice)
 
             ' Looping capture wraps the small buffer, so reading from the write cursor gets the
             ' latest frames.
@@ -91,7 +92,7 @@ Public Class VU_Sound_Form
 
     Public Sub [Stop]()
 
-        ' The thread must end before the buffer it reads is disposed.
+        ' The thread must end before the buffer it reads is disposed, and the buffer before its device.
         If liveVolumeThread IsNot Nothing Then
             liveVolumeThread.Abort()
             liveVolumeThread.Join()
@@ -103,6 +104,10 @@ Public Class VU_Sound_Form
             End If
             buffer.Dispose()
             buffer = Nothing
+        End If
+        If captureDevice IsNot Nothing Then
+            captureDevice.Dispose()
+            captureDevice = Nothing
         End If
 
     End Sub

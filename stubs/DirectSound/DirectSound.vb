@@ -67,10 +67,16 @@ Public Class CaptureDevicesCollection
 End Class
 
 Public Class Capture
+    Implements IDisposable
+
     Friend ReadOnly File As String
 
     Public Sub New(driverGuid As Guid)
         File = New CaptureDevicesCollection().FileOf(driverGuid)
+    End Sub
+
+    ' A file device holds nothing open.
+    Public Sub Dispose() Implements IDisposable.Dispose
     End Sub
 End Class
 
