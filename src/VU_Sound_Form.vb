@@ -115,8 +115,6 @@ Public Class VU_Sound_Form
     Public Sub updateProgress()
 
         While (True)
-            Dim sleepDelay As Integer = Me.m_frameDelay
-            Const EIGHT_BIT_RANGE As Integer = 256
             Const DB_ENTRY As Integer = 20
 
             Dim wave As Array
@@ -134,8 +132,7 @@ Public Class VU_Sound_Form
             Lval = 0
             Rval = 0
 
-            ' Bound 7 is SAMPLES − 1 and must change with it.
-            For i = 0 To 7
+            For i = 0 To SAMPLES - 1
 
                 If CShort(wave.GetValue(i, 0, 0)) < 0 Then
                     Lval = Lval - CShort(wave.GetValue(i, 0, 0))
