@@ -17,7 +17,7 @@ Public Class Form1
         myMeter.Start()
     End Sub
 
-    Private Sub FindButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim myMeter As New VolumeMeter
         myMeter.FindDevices()
 
@@ -34,10 +34,10 @@ Public Class Form1
         Private buffer As Microsoft.DirectX.DirectSound.CaptureBuffer
         Private liveVolumeThread As System.Threading.Thread
         ''' <summary>
-        ''' Shapes each Read result as 8 x 2 x 1 Shorts, indexed (sample, channel, 0). The first two
-        ''' values must stay equal to SAMPLES and format.Channels.
+        ''' Shapes each Read result as SAMPLES x 2 x 1 Shorts, indexed (sample, channel, 0). The
+        ''' second value must stay equal to format.Channels.
         ''' </summary>
-        Private Shared SAMPLE_FORMAT_ARRAY() As Integer = New Integer() {8, 2, 1}
+        Private Shared SAMPLE_FORMAT_ARRAY() As Integer = New Integer() {SAMPLES, 2, 1}
         Private m_sampleDelay As Integer = 100
         Private m_frameDelay As Integer = 10
         Private m_autoStart As Boolean = True
@@ -79,7 +79,7 @@ Public Class Form1
                 format.Channels = 2
                 ' 2 channels * 16 bits / 8 = 4 bytes per frame, so AverageBytesPerSecond is 4 *
                 ' 44100 = 176400.
-                format.BlockAlign = CType(((format.Channels * format.BitsPerSample) / 8), Short)
+                format.BlockAlign = format.Channels * format.BitsPerSample / 8
                 format.AverageBytesPerSecond = format.BlockAlign * format.SamplesPerSecond
                 format.FormatTag = Microsoft.DirectX.DirectSound.WaveFormatTag.Pcm
                 bufferDescription.Format = format
@@ -102,8 +102,8 @@ Public Class Form1
 
 
         Public Sub updateProgress()
-            Dim deltaA As Double
-            Dim deltaB As Double
+            Dim absIncrement1 As Double
+            Dim absIncrement2 As Double
             Dim progress1 As Double
             Dim progress2 As Double
             Dim increment1 As Double
@@ -146,12 +146,12 @@ Public Class Form1
                 ' the bar stays put.
                 If System.Math.Abs(increment1) < 0.01 Then increment1 = System.Math.Sign(delta1) * 0.01
 
-                deltaA = System.Math.Abs(increment1)
+                absIncrement1 = System.Math.Abs(increment1)
 
                 increment2 = delta2 / sampleDelay * frameDelay
                 If System.Math.Abs(increment2) < 0.01 Then increment2 = System.Math.Sign(delta2) * 0.01
 
-                deltaB = System.Math.Abs(increment2)
+                absIncrement2 = System.Math.Abs(increment2)
 
                 ' Update progress in frames; stop updating progress if we've reached the required level.
                 If Form1.ProgressBar1.Value = samples1 AndAlso Form1.ProgressBar2.Value = samples2 Then
@@ -163,17 +163,17 @@ Public Class Form1
                         If Form1.ProgressBar1.Value <> samples1 Then
                             ' When the remaining gap is no larger than one step, the bar snaps to
                             ' the target. This prevents overshoot and lets the inner loop end.
-                            If deltaA < System.Math.Abs(samples1 - Form1.ProgressBar1.Value) Then
+                            If absIncrement1 < System.Math.Abs(samples1 - Form1.ProgressBar1.Value) Then
                                 progress1 = progress1 + increment1
-                                Form1.ProgressBar1.Value = CInt(Fix(System.Math.Round(progress1)))
+                                Form1.ProgressBar1.Value = CInt(System.Math.Round(progress1))
                             Else
                                 Form1.ProgressBar1.Value = samples1
                             End If
                         End If
                         If Form1.ProgressBar2.Value <> samples2 Then
-                            If deltaB < System.Math.Abs(samples2 - Form1.ProgressBar2.Value) Then
+                            If absIncrement2 < System.Math.Abs(samples2 - Form1.ProgressBar2.Value) Then
                                 progress2 = progress2 + increment2
-                                Form1.ProgressBar2.Value = CInt(Fix(System.Math.Round(progress2)))
+                                Form1.ProgressBar2.Value = CInt(System.Math.Round(progress2))
                             Else
                                 Form1.ProgressBar2.Value = samples2
                             End If
